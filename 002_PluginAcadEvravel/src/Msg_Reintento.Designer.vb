@@ -1,0 +1,143 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Msg_Reintento
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Msg_Reintento))
+        Me.bAceptar = New System.Windows.Forms.Button()
+        Me.bCancelar = New System.Windows.Forms.Button()
+        Me.PanelContenido = New System.Windows.Forms.Panel()
+        Me.PBError = New System.Windows.Forms.PictureBox()
+        Me.lReintento = New System.Windows.Forms.Label()
+        Me.PanelBotones = New System.Windows.Forms.Panel()
+        Me.PanelContenido.SuspendLayout()
+        CType(Me.PBError, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.PanelBotones.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'bAceptar
+        '
+        Me.bAceptar.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.bAceptar.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.bAceptar.Location = New System.Drawing.Point(9, 10)
+        Me.bAceptar.Margin = New System.Windows.Forms.Padding(4)
+        Me.bAceptar.Name = "bAceptar"
+        Me.bAceptar.Size = New System.Drawing.Size(100, 28)
+        Me.bAceptar.TabIndex = 1
+        Me.bAceptar.Text = "Sí"
+        Me.bAceptar.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.bAceptar.UseVisualStyleBackColor = True
+        '
+        'bCancelar
+        '
+        Me.bCancelar.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.bCancelar.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.bCancelar.Location = New System.Drawing.Point(117, 10)
+        Me.bCancelar.Margin = New System.Windows.Forms.Padding(4)
+        Me.bCancelar.Name = "bCancelar"
+        Me.bCancelar.Size = New System.Drawing.Size(100, 28)
+        Me.bCancelar.TabIndex = 2
+        Me.bCancelar.Text = "No"
+        Me.bCancelar.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.bCancelar.UseVisualStyleBackColor = True
+        '
+        'PanelContenido
+        '
+        Me.PanelContenido.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.PanelContenido.Controls.Add(Me.PBError)
+        Me.PanelContenido.Controls.Add(Me.lReintento)
+        Me.PanelContenido.Dock = System.Windows.Forms.DockStyle.Top
+        Me.PanelContenido.Location = New System.Drawing.Point(0, 0)
+        Me.PanelContenido.Margin = New System.Windows.Forms.Padding(4)
+        Me.PanelContenido.Name = "PanelContenido"
+        Me.PanelContenido.Size = New System.Drawing.Size(231, 112)
+        Me.PanelContenido.TabIndex = 3
+        '
+        'PBError
+        '
+        Me.PBError.BackColor = System.Drawing.Color.Transparent
+        Me.PBError.BackgroundImage = Global.Plugin_Acad_Evravel.My.Resources.Resources.pregunta
+        Me.PBError.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.PBError.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.PBError.Location = New System.Drawing.Point(11, 11)
+        Me.PBError.Margin = New System.Windows.Forms.Padding(4)
+        Me.PBError.Name = "PBError"
+        Me.PBError.Size = New System.Drawing.Size(50, 50)
+        Me.PBError.TabIndex = 2
+        Me.PBError.TabStop = False
+        '
+        'lReintento
+        '
+        Me.lReintento.AutoSize = True
+        Me.lReintento.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lReintento.Location = New System.Drawing.Point(69, 26)
+        Me.lReintento.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.lReintento.Name = "lReintento"
+        Me.lReintento.Size = New System.Drawing.Size(12, 17)
+        Me.lReintento.TabIndex = 0
+        Me.lReintento.Text = "."
+        '
+        'PanelBotones
+        '
+        Me.PanelBotones.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.PanelBotones.Controls.Add(Me.bAceptar)
+        Me.PanelBotones.Controls.Add(Me.bCancelar)
+        Me.PanelBotones.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.PanelBotones.Location = New System.Drawing.Point(0, 75)
+        Me.PanelBotones.Margin = New System.Windows.Forms.Padding(4)
+        Me.PanelBotones.Name = "PanelBotones"
+        Me.PanelBotones.Size = New System.Drawing.Size(231, 48)
+        Me.PanelBotones.TabIndex = 4
+        '
+        'Msg_Reintento
+        '
+        Me.AcceptButton = Me.bAceptar
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.bCancelar
+        Me.ClientSize = New System.Drawing.Size(231, 123)
+        Me.Controls.Add(Me.PanelBotones)
+        Me.Controls.Add(Me.PanelContenido)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.Margin = New System.Windows.Forms.Padding(4)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "Msg_Reintento"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = " Error en selección ..."
+        Me.PanelContenido.ResumeLayout(False)
+        Me.PanelContenido.PerformLayout()
+        CType(Me.PBError, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.PanelBotones.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents bAceptar As Button
+    Friend WithEvents bCancelar As Button
+    Friend WithEvents PanelContenido As Panel
+    Friend WithEvents PanelBotones As Panel
+    Friend WithEvents lReintento As Label
+    Friend WithEvents PBError As PictureBox
+End Class
