@@ -27,7 +27,7 @@ Public Class Plugin_Acad_Evravel
 
     Dim cargandoPlanta As Boolean = False 'Para comprobar si estamos cargando la planta
 
-    Dim visibilidadActualPolilinea As Boolean = False 'Indica el estado actual de visibilidad de la polilínea del perfil
+    Dim visibilidadActualPolilinea As Boolean = True 'Indica el estado actual de visibilidad de la polilínea del perfil
     Dim finParpadeo As Boolean = False 'Se activa cuando se ha eliminado la instancia de la polilínea
     Dim fozarFinParpadeo As Boolean = False 'Se activa cuando el usuario cierra el perfil
     Dim polilineaBorrada As Boolean = False 'Se activa cuando el usuario borra la polilínea para llamar a la función sin que se lance ninguna excepción
