@@ -320,15 +320,19 @@ Namespace DatabaseServices
 
         Public ReadOnly Property StartPoint As Point3d
             Get
-                Return New Point3d(Center.X + Radius * Math.Cos(StartAngle), Center.Y + Radius * Math.Sin(StartAngle), Center.Z)
+                Return PuntoEnAngulo(StartAngle)
             End Get
         End Property
 
         Public ReadOnly Property EndPoint As Point3d
             Get
-                Return New Point3d(Center.X + Radius * Math.Cos(EndAngle), Center.Y + Radius * Math.Sin(EndAngle), Center.Z)
+                Return PuntoEnAngulo(EndAngle)
             End Get
         End Property
+
+        Private Function PuntoEnAngulo(angulo As Double) As Point3d
+            Return New Point3d(Center.X + Radius * Math.Cos(angulo), Center.Y + Radius * Math.Sin(angulo), Center.Z)
+        End Function
     End Class
 
     Public Class Circle
