@@ -56,7 +56,7 @@ Public MustInherit Class PruebaConDibujo
         Try
             accion()
         Finally
-            temporizador.Stop()
+            temporizador.Dispose()
             Console.SetOut(consola)
         End Try
         Return salida.ToString()

@@ -5,7 +5,6 @@
 Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports Autodesk.AutoCAD.ApplicationServices
-Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Runtime
 
 Public NotInheritable Class Anfitrion
@@ -36,11 +35,9 @@ Public NotInheritable Class Anfitrion
     ''' la entrada. Lo enviado con SendStringToExecute se lee antes que la consola.
     ''' </summary>
     Public Shared Sub LineaDeComandos()
-        Dim base = Application.DocumentManager.MdiActiveDocument.Database
         Console.WriteLine("Entidades del dibujo (handle, tipo, capa):")
-        For Each id In base.espacioModelo
-            Dim entidad = CType(base.objetos(id.Handle), Entity)
-            Console.WriteLine(String.Format("  {0,-4} {1,-11} {2,-15} {3}", id, entidad.GetRXClass().DxfName, entidad.GetType().Name, entidad.Layer))
+        For Each entidad In Application.DocumentManager.MdiActiveDocument.Database.EntidadesEspacioModelo()
+            Console.WriteLine(String.Format("  {0,-4} {1,-11} {2,-15} {3}", entidad.ObjectId, entidad.GetRXClass().DxfName, entidad.GetType().Name, entidad.Layer))
         Next
         terminar = False
         Do Until terminar

@@ -484,6 +484,11 @@ Namespace DatabaseServices
             Return objeto.ObjectId
         End Function
 
+        'Las entidades del espacio modelo, en el orden en que se añadieron
+        Friend Function EntidadesEspacioModelo() As IEnumerable(Of Entity)
+            Return espacioModelo.Select(Function(id) CType(objetos(id.Handle), Entity))
+        End Function
+
         Friend Function Registrar(objeto As DBObject) As ObjectId
             objeto.id = New ObjectId(Me, siguienteHandle)
             objetos(siguienteHandle) = objeto

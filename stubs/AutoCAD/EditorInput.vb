@@ -165,9 +165,7 @@ Namespace EditorInput
         Private Function BuscarEntidad(handle As String) As Entity
             Dim numero As Long
             If Not Long.TryParse(handle, NumberStyles.HexNumber, CultureInfo.InvariantCulture, numero) Then Return Nothing
-            Dim base = documento.Database
-            If Not base.espacioModelo.Contains(New ObjectId(base, numero)) Then Return Nothing
-            Return CType(base.objetos(numero), Entity)
+            Return documento.Database.EntidadesEspacioModelo().FirstOrDefault(Function(e) e.ObjectId.Handle = numero)
         End Function
 
         Public Function GetEntity(options As PromptEntityOptions) As PromptEntityResult
@@ -193,7 +191,7 @@ Namespace EditorInput
             Dim texto = If(documento.LeerEntrada(), "").Trim()
             Dim entidades As IEnumerable(Of Entity)
             If texto.Equals("ALL", StringComparison.OrdinalIgnoreCase) Then
-                entidades = documento.Database.espacioModelo.Select(Function(id) CType(documento.Database.objetos(id.Handle), Entity))
+                entidades = documento.Database.EntidadesEspacioModelo()
             Else
                 entidades = texto.Split({" "c, ","c}, StringSplitOptions.RemoveEmptyEntries).Select(AddressOf BuscarEntidad).Where(Function(e) e IsNot Nothing)
             End If
