@@ -76,7 +76,7 @@ Public NotInheritable Class Anfitrion
                 Console.Write("Archivo de menú: ")
                 Dim archivo = documento.LeerEntrada()
                 If IO.File.Exists(archivo) Then
-                    menusCargados.Add(IO.Path.GetFileNameWithoutExtension(archivo))
+                    menusCargados.Add(IO.Path.GetFileNameWithoutExtension(archivo.Replace("\"c, "/"c)))
                     Console.WriteLine(String.Format("Menú {0} cargado.", archivo))
                 Else
                     Console.WriteLine(String.Format("No se encuentra el archivo de menú {0}.", archivo))
