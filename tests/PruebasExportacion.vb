@@ -87,11 +87,7 @@ Public Class PruebasExportacion
         Preparar(planta)
         Ejecutar("", AddressOf plugin.DesSeleccionarTodo)
         Assert.Empty(plugin.apoyos)
-
-        Ejecutar("", AddressOf plugin.ExportarAIPP, Pulsar("bContinuar"))
-        Ejecutar(perfil & vbLf, AddressOf plugin.CargarPerfil)
-        Ejecutar("", AddressOf plugin.ExportarAIPP, Pulsar("bContinuar"))
-        Assert.Equal({"No se ha seleccionado ningún perfil.", "No se ha seleccionado ninguna planta."}, dialogos)
+        ComprobarQueOlvidoPerfilYPlanta()
     End Sub
 
     <Fact>
@@ -100,7 +96,11 @@ Public Class PruebasExportacion
         Assert.True(Termina("QSAVE"))
         Ejecutar(perfil & vbLf, AddressOf plugin.CargarPerfil)
         Assert.True(Termina("CLOSE"))
+        ComprobarQueOlvidoPerfilYPlanta()
+    End Sub
 
+    'Exportar pide primero el perfil y, cargado éste, la planta: los dos se han olvidado
+    Private Sub ComprobarQueOlvidoPerfilYPlanta()
         Ejecutar("", AddressOf plugin.ExportarAIPP, Pulsar("bContinuar"))
         Ejecutar(perfil & vbLf, AddressOf plugin.CargarPerfil)
         Ejecutar("", AddressOf plugin.ExportarAIPP, Pulsar("bContinuar"))
