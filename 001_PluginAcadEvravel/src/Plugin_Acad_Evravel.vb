@@ -18,6 +18,7 @@ Public Class Plugin_Acad_Evravel
     ''' Declared without a type, so every member access on it is late-bound.
     ''' </summary>
     Dim PolilineaPerfil = Nothing 'Objeto de tipo entidad donde se recogerá el trazado del perfil
+    Dim idPolilineaPerfil As ObjectId 'Identificador de la polilínea del perfil, para abrirla de nuevo en cada transacción
     Dim AcadBDPerfil As Database = Nothing 'Objeto Base de datos que hace referencia a la base de datos de AutoCad que contiene el perfil
     Dim AcadEditPerfil As Editor = Nothing 'Objeto Editor que hace referencia al Editor de la línea de comandos de AutoCAD
     Dim AcadDocPerfil As Document = Nothing 'Objeto Document que hace referencia al documento cuya base de datos y editor se quieren usar
@@ -55,7 +56,7 @@ Public Class Plugin_Acad_Evravel
                 'Objeto Transacción para realizar cambios en la BD
                 Using t As Transaction = AcadBDPerfil.TransactionManager.StartTransaction()
                     Try
-                        pl = t.GetObject(PolilineaPerfil.objectID, OpenMode.ForWrite)
+                        pl = t.GetObject(idPolilineaPerfil, OpenMode.ForWrite)
 
                         'Visibilidad
                         pl.Visible = visible
@@ -96,7 +97,10 @@ Public Class Plugin_Acad_Evravel
             Dim obj 'As Object
             ' The profile length is the horizontal span between its end points, not the polyline's
             ' length along its vertices.
-            longitudPerfil = Math.Abs(PolilineaPerfil.EndPoint.X - PolilineaPerfil.StartPoint.X)
+            Using acadTranPerfil = AcadBDPerfil.TransactionManager.StartTransaction()
+                PolilineaPerfil = acadTranPerfil.GetObject(idPolilineaPerfil, OpenMode.ForRead)
+                longitudPerfil = Math.Abs(PolilineaPerfil.EndPoint.X - PolilineaPerfil.StartPoint.X)
+            End Using
             For Each pos As ObjectId In AcadSelectionSet.GetObjectIds()
                 obj = acadTran.GetObject(pos, OpenMode.ForRead)
                 ' Only entities on the chosen layer count. Entities on other layers are ignored
@@ -407,6 +411,7 @@ Public Class Plugin_Acad_Evravel
                     Dim tipoEntidad As String = entidad.GetRXClass().DxfName
                     If tipoEntidad = "POLYLINE" OrElse tipoEntidad = "LWPOLYLINE" Then
                         PolilineaPerfil = entidad
+                        idPolilineaPerfil = entidad.ObjectId
                     ElseIf Application.ShowModalDialog(New Msg_Reintento("No se ha seleccionado ninguna polilínea. ¿ Deseas intentarlo de nuevo ?")) = DialogResult.OK Then
                         CargarPerfil()
                     End If
@@ -547,6 +552,8 @@ Public Class Plugin_Acad_Evravel
 
                                             'BBDD Perfil
                                             Using acadTran = AcadBDPerfil.TransactionManager.StartTransaction()
+                                                'La polilínea leída al cargar el perfil se cerró con su transacción: la abrimos de nuevo
+                                                PolilineaPerfil = acadTran.GetObject(idPolilineaPerfil, OpenMode.ForRead)
                                                 'Hay que distinguir si la polilínea es 3D o 2D ya que los métodos varían.
                                                 If PolilineaPerfil.GetRXClass().DxfName = "POLYLINE" Then
 

@@ -99,6 +99,8 @@ Namespace DatabaseServices
     Public MustInherit Class DBObject
         Private ReadOnly nombreDxf As String
         Friend id As ObjectId
+        'Se cierra al terminar la transacción que lo abrió; abierto de nuevo, vuelve a poder leerse
+        Friend cerrado As Boolean
 
         Protected Sub New(nombreDxf As String)
             Me.nombreDxf = nombreDxf
@@ -119,6 +121,11 @@ Namespace DatabaseServices
         Public Function GetRXClass() As RXClass
             Return New RXClass(nombreDxf)
         End Function
+
+        'Como en AutoCAD, la geometría de un objeto cerrado no se puede leer
+        Friend Sub ComprobarAbierto()
+            If cerrado Then Throw New InvalidOperationException("El objeto no está abierto: su transacción ha terminado.")
+        End Sub
 
         'Los objetos que contienen otros (vértices) los registran en la base de datos a la vez
         Friend Overridable Sub RegistrarContenido()
@@ -160,12 +167,14 @@ Namespace DatabaseServices
 
         Public ReadOnly Property StartPoint As Point3d
             Get
+                ComprobarAbierto()
                 Return Puntos()(0)
             End Get
         End Property
 
         Public ReadOnly Property EndPoint As Point3d
             Get
+                ComprobarAbierto()
                 Dim lista = Puntos()
                 Return lista(lista.Count - 1)
             End Get
@@ -174,6 +183,7 @@ Namespace DatabaseServices
         'Suma de los tramos rectos, más el de cierre si la polilínea está cerrada
         Public ReadOnly Property Length As Double
             Get
+                ComprobarAbierto()
                 Dim lista = Puntos()
                 Dim longitud As Double = 0
                 For i As Integer = 1 To lista.Count - 1
@@ -200,11 +210,13 @@ Namespace DatabaseServices
 
         Public ReadOnly Property NumberOfVertices As Integer
             Get
+                ComprobarAbierto()
                 Return vertices.Count
             End Get
         End Property
 
         Public Function GetPoint2dAt(index As Integer) As Point2d
+            ComprobarAbierto()
             Return vertices(index)
         End Function
 
@@ -260,6 +272,7 @@ Namespace DatabaseServices
         End Sub
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            ComprobarAbierto()
             Return vertices.ConvertAll(Function(v) v.ObjectId).GetEnumerator()
         End Function
 
@@ -511,12 +524,14 @@ Namespace DatabaseServices
     End Class
 
     ''' <summary>
-    ''' Los objetos se modifican en memoria al momento; Commit no tiene nada más que hacer.
+    ''' Los objetos se modifican en memoria al momento; Commit no tiene nada más que hacer. Al terminar,
+    ''' cierra los objetos que abrió.
     ''' </summary>
     Public Class Transaction
         Implements IDisposable
 
         Private ReadOnly base As Database
+        Private ReadOnly abiertos As New List(Of DBObject)
 
         Friend Sub New(base As Database)
             Me.base = base
@@ -526,13 +541,19 @@ Namespace DatabaseServices
             If id.Base IsNot base OrElse Not base.objetos.ContainsKey(id.Handle) Then
                 Throw New ArgumentException("El objeto no pertenece a esta base de datos.")
             End If
-            Return base.objetos(id.Handle)
+            Dim objeto = base.objetos(id.Handle)
+            objeto.cerrado = False
+            abiertos.Add(objeto)
+            Return objeto
         End Function
 
         Public Sub Commit()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
+            For Each objeto In abiertos
+                objeto.cerrado = True
+            Next
         End Sub
     End Class
 
