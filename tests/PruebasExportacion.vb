@@ -152,4 +152,17 @@ Public Class PruebasExportacion
         Assert.Equal({False, True, False, False}, aceptarActivo)
         Assert.Equal({"Configuración"}, dialogos)
     End Sub
+
+    'El mismo diálogo mostrado otra vez sigue con una fila por apoyo
+    <Fact>
+    Public Sub Configuracion_MostradaDosVeces_TieneUnaFilaPorApoyo()
+        Dim configuracion As New Plugin_Acad_Evravel.DatosConfiguracion()
+        configuracion.setApoyos(New List(Of Plugin_Acad_Evravel.cApoyo) From {New Plugin_Acad_Evravel.cApoyo(10, 0, 10, 8), New Plugin_Acad_Evravel.cApoyo(20, 0, 20, 4),
+                                                                          New Plugin_Acad_Evravel.cApoyo(30, 0, 30, 12)})
+        For vez = 1 To 2
+            Ejecutar("", Sub() ApplicationServices.Application.ShowModalDialog(configuracion), Pulsar("bCancelar"))
+        Next
+        Dim filas = Control(Of DataGridView)(configuracion, "DGVApoyos").Rows.Cast(Of DataGridViewRow)()
+        Assert.Equal({"1|2", "2|1", "3|3", "|"}, filas.Select(Function(f) f.Cells(0).Value & "|" & f.Cells(1).Value))
+    End Sub
 End Class

@@ -69,9 +69,11 @@ Public Class DatosConfiguracion
         End If
         If apoyos.Count <> 0 Then
             DGVApoyos.Visible = True
-            ' User row-adding is left on, so the grid starts with one row; adding Count - 1 gives
-            ' the Count rows Cargar_Apoyos fills.
-            If apoyos.Count > 1 Then DGVApoyos.Rows.Add(apoyos.Count - 1)
+            ' User row-adding is left on, so the grid always ends in its empty new row, which keeps
+            ' no values; Count rows are added before it for Cargar_Apoyos to fill.
+            'Se vacía antes, por si el formulario se vuelve a mostrar
+            DGVApoyos.Rows.Clear()
+            DGVApoyos.Rows.Add(apoyos.Count)
             Call Cargar_Apoyos()
         Else
             DGVApoyos.Visible = False

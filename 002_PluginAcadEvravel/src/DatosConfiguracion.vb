@@ -83,9 +83,11 @@ Public Class DatosConfiguracion
 
         If apoyos.Count <> 0 Then
             DGVApoyos.Visible = True
-            ' The grid already holds one row, so adding Count - 1 leaves one row per pole for
-            ' filling by index.
-            If apoyos.Count > 1 Then DGVApoyos.Rows.Add(apoyos.Count - 1)
+            ' The grid always ends in its empty new row, which keeps no values, so one row per pole
+            ' is added before it for filling by index.
+            'Se vacía antes, por si el formulario se vuelve a mostrar
+            DGVApoyos.Rows.Clear()
+            DGVApoyos.Rows.Add(apoyos.Count)
             Call Cargar_Apoyos()
         Else
             DGVApoyos.Visible = False
