@@ -32,6 +32,18 @@ Public Class PruebasComandos
         Assert.Contains("2 objetos seleccionados!", salida)
     End Sub
 
+    'Con un mensaje corto el diálogo de reintento no se estrecha tanto que sus botones se salgan por la izquierda
+    <Fact>
+    Public Sub Reintento_ConMensajeCorto_MuestraLosBotonesEnteros()
+        Dim izquierdas As New List(Of Integer)
+        Ejecutar("", Sub() Application.ShowModalDialog(New Plugin_Acad_Evravel.Msg_Reintento("¿Sí?")),
+                 Sub(formulario)
+                     izquierdas.AddRange({"bAceptar", "bCancelar"}.Select(Function(boton) Control(Of Button)(formulario, boton).Left))
+                     formulario.Close()
+                 End Sub)
+        Assert.All(izquierdas, Sub(izquierda) Assert.InRange(izquierda, 0, Integer.MaxValue))
+    End Sub
+
     'Entidad de un tipo que cargar_planta no admite
     Private Class Punto
         Inherits Entity

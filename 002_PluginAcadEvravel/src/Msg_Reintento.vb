@@ -9,7 +9,8 @@ Public Class Msg_Reintento
         lReintento.Text = mensaje
         ' The width follows the text's right edge plus 20 pixels, so it must come after setting
         ' the text.
-        Me.Width = lReintento.Location.X + lReintento.Width + 20
+        'Nunca más estrecho que en el diseño, para que quepan los dos botones
+        Me.Width = Math.Max(Me.Width, lReintento.Location.X + lReintento.Width + 20)
 
     End Sub
 
