@@ -458,6 +458,9 @@ Public Class Plugin_Acad_Evravel
                     AcadSelectionSet = acadPrompt.Value
                     If Not IsNothing(AcadSelectionSet) Then
                         acadEdit.WriteMessage(vbCrLf & AcadSelectionSet.Count & " objetos seleccionados!")
+                        'Se quitan antes por si ya vigilaban este documento, para no añadirlos dos veces
+                        RemoveHandler AcadDocPlanta.CommandWillStart, AddressOf SupervisarInicioComando
+                        RemoveHandler AcadDocPlanta.CommandEnded, AddressOf SupervisarFinComando
                         AddHandler AcadDocPlanta.CommandWillStart, AddressOf SupervisarInicioComando
                         AddHandler AcadDocPlanta.CommandEnded, AddressOf SupervisarFinComando
                     End If
@@ -691,6 +694,8 @@ Public Class Plugin_Acad_Evravel
             End If
 
         Catch excepcion As System.Exception
+            'Cerramos el archivo de exportación si llegó a abrirse
+            If Not archivoExportacion Is Nothing Then archivoExportacion.Close()
             'Esta opción sólo entrará si ya se han seleccionado con anterioridad los archivos y se produce un error a la hora de exportarlos
             If existeArchivo Then
                 DesSelecionaPlanta()
