@@ -83,6 +83,7 @@ Module ControlResolucion
     ByVal dwFlags As Integer) As Integer
     End Function
     Private Const DISP_CHANGE_SUCCESSFUL As Integer = 0
+    Private Const ENUM_CURRENT_SETTINGS As Integer = -1
 
     Public Function SetResolution(Width As Integer,
                                   Height As Integer,
@@ -90,10 +91,12 @@ Module ControlResolucion
                                   As Boolean
 
         Dim DevM As New DEVMODE()
+        'La consulta necesita el tamaño de la estructura
+        DevM.dmSize = CShort(Marshal.SizeOf(GetType(DEVMODE)))
 
-        ' Nothing targets the current display device; index 0 reads the first mode in its list,
-        ' which supplies every field not overwritten below.
-        If EnumDisplaySettings(Nothing, 0, DevM) = False Then
+        ' Nothing targets the current display device; ENUM_CURRENT_SETTINGS reads its current
+        ' settings, which supply every field not overwritten below.
+        If EnumDisplaySettings(Nothing, ENUM_CURRENT_SETTINGS, DevM) = False Then
             Return False
         End If
         DevM.dmPelsWidth = Width
