@@ -104,7 +104,7 @@ Module ControlResolucion
         DevM.dmBitsPerPel = BitsPerPixel
         ' Flags 0 applies the mode for this session only. Any non-zero result, including
         ' restart-required, returns False.
-        Return ChangeDisplaySettings(DevM, 0) = 0
+        Return ChangeDisplaySettings(DevM, 0) = DISP_CHANGE_SUCCESSFUL
 
     End Function
     Public Sub AjustarResolucion()

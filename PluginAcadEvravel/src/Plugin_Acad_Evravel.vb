@@ -119,7 +119,7 @@ Public Class Plugin_Acad_Evravel
         If coincide = False Then Return -2
         ' Example: a profile from X=0 to X=1250.05 against plan polylines totalling 1250.00
         ' differs by 0.05 and returns 0. A total of 1249.80 differs by 0.25 and returns -1.
-        If longitudPerfil > longitudPlanta + 0.1 Or longitudPerfil < longitudPlanta - 0.1 Then
+        If longitudPerfil > longitudPlanta + CONST_MARGEN_ERROR_LONGITUD Or longitudPerfil < longitudPlanta - CONST_MARGEN_ERROR_LONGITUD Then
             Return -1
         End If
         Return 0
@@ -167,7 +167,7 @@ Public Class Plugin_Acad_Evravel
 
         'TOMA DE DATOS A PARTIR DEL DIBUJO
         'Estáticos
-        objConf.TBEscalaX.Text = 1000
+        objConf.TBEscalaX.Text = CONST_ESCALAX
         objConf.TBEscalaY.Text = escalaY
         objConf.TBCotaInicial.Text = cotaInicial
         objConf.setApoyos(apoyos)
@@ -494,9 +494,9 @@ Public Class Plugin_Acad_Evravel
         Dim cadenaEstrActivo As String = "" 'APOYOS
 
         'VARIABLES NECESARIAS PARA LA SECCIÓN USUARIO
-        Dim escalaX As Double = 1000 'Escala X (Será el valor con el que se debe dividir los ancho de las X para que queden normalizados en cuanto a metros)
-        Dim escalaY As Double = 250 'Escala Y (Será el valor con el que se debe dividir los ancho de las Y para que queden normalizados en cuanto a metros)
-        Dim cotaInicial As Double = 0 'Cota de la altura de la línea más alta al que descontaremos la cota de la línea inferior de cada tramo
+        Dim escalaX As Double = CONST_ESCALAX 'Escala X (Será el valor con el que se debe dividir los ancho de las X para que queden normalizados en cuanto a metros)
+        Dim escalaY As Double = CONST_ESCALAY 'Escala Y (Será el valor con el que se debe dividir los ancho de las Y para que queden normalizados en cuanto a metros)
+        Dim cotaInicial As Double = CONST_COTAINICIAL 'Cota de la altura de la línea más alta al que descontaremos la cota de la línea inferior de cada tramo
         Dim archivoExportacion As StreamWriter = Nothing  'Archivo de exportación
 
         'Variables locales para la entidad a manipular en esta función
