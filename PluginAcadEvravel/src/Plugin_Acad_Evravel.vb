@@ -366,7 +366,7 @@ Public Class Plugin_Acad_Evravel
 
     Private Function ExisteBloqueReferenciado(ByRef listaBloquesReferenciados As List(Of BlockReference), ByVal nombreBloqueABuscar As String) As Boolean
         For Each bloque As BlockReference In listaBloquesReferenciados
-            If bloque.Name.ToString.Equals(nombreBloqueABuscar) Then Return True
+            If bloque.Name.Equals(nombreBloqueABuscar) Then Return True
         Next
         Return False
     End Function
@@ -530,7 +530,7 @@ Public Class Plugin_Acad_Evravel
                                 Case 0
                                     'Solicitamos la ubicación del archivo para la exportación y comprobamos que podemos crearlo
                                     Dim dialogoGuardar = New SaveFileDialog()
-                                    dialogoGuardar.Filter = ("Archivo exportación planos postewin(*.aipp)|*.aipp")
+                                    dialogoGuardar.Filter = "Archivo exportación planos postewin(*.aipp)|*.aipp"
                                     Try
                                         If dialogoGuardar.ShowDialog = DialogResult.OK Then
                                             ' Cancelling the dialog leaves archivoExportacion as
@@ -781,7 +781,6 @@ Public Class Plugin_Acad_Evravel
    Public Sub SeleccionarPuntoOrigen()
         Dim acadDoc As Document = Application.DocumentManager.MdiActiveDocument
         Dim acadEdit As Editor = acadDoc.Editor
-        Dim acadBd As Database = acadDoc.Database
 
         Dim opcionesMensajeGrabarFlecha As New PromptPointOptions("")
         opcionesMensajeGrabarFlecha.Message = String.Format("{0}Precise el punto origen: ", vbLf)
@@ -843,8 +842,6 @@ Public Class Plugin_Acad_Evravel
     'Captura las líneas (apoyos) de la capa "Apoyos"
     <CommandMethod("sel_apoyos")> _
    Public Sub SeleccionarApoyos()
-        Dim varX1 As String = Nothing
-
         'Borro la estructura previendo una nueva selección de apoyos
         apoyos.Clear()
 
