@@ -502,7 +502,7 @@ Public Class Plugin_Acad_Evravel
         'Variables locales para la entidad a manipular en esta función
         Dim existeArchivo As Boolean = False
 
-        Dim listadoBloquesReferenciados As Integer 'Nos dice el número de bloques que hay en la colección de bloques
+        Dim numeroBloquesReferenciados As Integer 'Nos dice el número de bloques que hay en la colección de bloques
         Dim cadenaParametrosBloques As String 'String donde se guardarán los bloques a analizar
         Dim masterObject = Nothing 'Objeto genérico que almacenará el objeto a estudiar
 
@@ -630,13 +630,13 @@ Public Class Plugin_Acad_Evravel
                                                 'La hacemos fuera por si hay un bloque anidado
                                                 cadenaParametrosBloques = ""
                                                 If bloquesReferenciadosArray.Count > 0 Then
-                                                    listadoBloquesReferenciados = bloquesReferenciadosArray.Count
+                                                    numeroBloquesReferenciados = bloquesReferenciadosArray.Count
                                                     ' The bound is taken before the loop because
                                                     ' ObtenerBloques appends nested blocks to this list
                                                     ' while it runs. Those nested definitions are
                                                     ' written by the recursion itself, so each block
                                                     ' name is emitted only once.
-                                                    For contadorBloque = 0 To listadoBloquesReferenciados - 1
+                                                    For contadorBloque = 0 To numeroBloquesReferenciados - 1
                                                         cadenaParametrosBloques &= Me.ObtenerBloques(bloquesReferenciadosArray, contadorBloque, acadTran)
                                                     Next
                                                 End If
@@ -782,9 +782,9 @@ Public Class Plugin_Acad_Evravel
         Dim acadDoc As Document = Application.DocumentManager.MdiActiveDocument
         Dim acadEdit As Editor = acadDoc.Editor
 
-        Dim opcionesMensajeGrabarFlecha As New PromptPointOptions("")
-        opcionesMensajeGrabarFlecha.Message = String.Format("{0}Precise el punto origen: ", vbLf)
-        Dim punto As PromptPointResult = acadDoc.Editor.GetPoint(opcionesMensajeGrabarFlecha)
+        Dim opcionesPuntoOrigen As New PromptPointOptions("")
+        opcionesPuntoOrigen.Message = String.Format("{0}Precise el punto origen: ", vbLf)
+        Dim punto As PromptPointResult = acadDoc.Editor.GetPoint(opcionesPuntoOrigen)
 
         ' Only Cancel counts as no point; every other status stores punto.Value.
         If punto.Status <> PromptStatus.Cancel Then
